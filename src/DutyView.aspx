@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="DutyView.aspx.vb" Inherits="HK_DutyView" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="DutyView.aspx.vb" Inherits="HK_DutyView" %>
 
 <!doctype html>
 <html>
@@ -12,6 +12,9 @@
     <link href="../CSS/EMRPatientRecord.css" rel="stylesheet" type="text/css" />
     <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" type="text/css" />
     <%= HttpUtility.JavaScriptStringEncode(Request("dpSlno")) %>
+    <script src="node_modules/jquery/dist/jquery.min.js" type="text/javascript"></script>
+    <script src="DutyView.js" type="text/javascript"></script>
+    <script src="node_modules/jquery-ui/jquery-ui.js" type="text/javascript"></script>
 </head>
 <body>
     <form id="form1" runat="server">
@@ -206,7 +209,7 @@
                             
                         </div>
                         <div class="popdivIndStyle">
-                            Exchanged Shift:<asp:UpdatePanel ID="upd1" runat="server" style="margin-top: -17px;">
+                            Exchanged Shift:<asp:UpdatePanel ID="upd1" runat="server">
                                 <ContentTemplate>
                                     <asp:DropDownList ID="cmbExShift" AutoPostBack="true" runat="server"
                                         Style="margin-left: 105px; width: 31%;" class="input_single">

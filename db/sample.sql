@@ -1,0 +1,25 @@
+-- Sample data: schedule 1, from yesterday to four days ahead (dates relative to CURRENT_DATE).
+INSERT INTO HK_SHIFT VALUES ('M', 'MORNING'), ('E', 'EVENING');
+
+INSERT INTO EMPMASTER VALUES
+    ('E001', 'ANITA JOSE', 'HK'), ('E002', 'BINU MATHEW', 'HK'), ('E003', 'CHITRA NAIR', 'HK'),
+    ('E004', 'DEEPAK RAJ', 'HK'), ('E005', 'FATHIMA K', 'HK'), ('E006', 'GEORGE PAUL', 'HK'),
+    ('N001', 'SUMA NURSE', 'NS');
+
+INSERT INTO HK_DUTYPLANDETL (DP_SLNO, DPD_SDATE, EM_CODE, SH_CODE, HLC_LOCATION, NSC_DESC, BDC_NO, FLOOR_DESC, DPC_REMARKS, HDC_ONLEAVE, HDC_COMPLETED) VALUES
+    ('1', CURRENT_DATE - 1, 'E001', 'M', 'LOBBY', 'NS1', '101', 'GROUND FLOOR', NULL, 'N', 'N'),
+    ('1', CURRENT_DATE + 1, 'E001', 'M', 'WARD A', 'NS2', '201', 'FIRST FLOOR', 'DEEP CLEAN', 'N', 'N'),
+    ('1', CURRENT_DATE + 1, 'E001', 'M', 'WARD B', 'NS2', '202', 'FIRST FLOOR', NULL, 'N', 'N'),
+    ('1', CURRENT_DATE + 1, 'E002', 'M', 'PHARMACY', 'NS1', '103', 'GROUND FLOOR', NULL, 'N', 'N'),
+    ('1', CURRENT_DATE + 1, 'E003', 'E', 'ICU', 'NS3', '301', 'SECOND FLOOR', NULL, 'N', 'N'),
+    ('1', CURRENT_DATE + 1, 'E004', 'E', 'OT', 'NS3', '302', 'SECOND FLOOR', NULL, 'N', 'N'),
+    ('1', CURRENT_DATE + 2, 'E002', 'M', 'WARD A', 'NS2', '203', 'FIRST FLOOR', NULL, 'Y', 'N'),
+    ('1', CURRENT_DATE + 2, 'E003', 'E', 'LOBBY', 'NS1', '104', 'GROUND FLOOR', NULL, 'N', 'N'),
+    ('1', CURRENT_DATE + 3, 'E004', 'M', 'ICU', 'NS3', '303', 'SECOND FLOOR', NULL, 'N', 'Y'),
+    ('1', CURRENT_DATE + 4, 'E001', 'E', 'OT', 'NS3', '304', 'SECOND FLOOR', NULL, 'N', 'N'),
+    ('2', CURRENT_DATE + 1, 'E005', 'E', 'CANTEEN', 'NS1', '105', 'GROUND FLOOR', NULL, 'N', 'N');
+UPDATE HK_DUTYPLANDETL SET HDC_LEAVETYPE = 'FULL_DAY', HDC_LEAVEDESC = 'Full Day Leave -' WHERE HDC_ONLEAVE = 'Y';
+
+INSERT INTO USERMASTER VALUES ('H1', 'SUP1', 'SUPERVISOR'), ('H1', 'CLK1', 'CLERK');
+INSERT INTO USERMENU VALUES ('H1', 'SUP1', 'HK', 'S', 'HK_DUTY_VIEW'), ('H1', 'SUP1', 'HK', 'S', 'HK_COMPLETE_MARKING'),
+                            ('H1', 'CLK1', 'HK', 'S', 'HK_DUTY_VIEW');
