@@ -32,7 +32,11 @@ function filterRows() {
 // Called by ASP.NET AJAX after the first load and after each partial postback, which rebuilds the rows.
 function pageLoad() {
     var rights = $('#hdnRights').val() === 'Y';
+    // the fields lie above the overlay that shows with them (both are ui-front; the later one is on top)
+    $('.modaldialog-main').addClass('ui-front').css('position', 'relative');
     $('#divLeaveContent').hide();
+    // the rebuilt fields start hidden: the overlay stays only where the server's answer showed them again
+    $('#divOverlaymsg').toggle($('#divTransfer, #divExchange').is(':visible'));
     $('.ComplRights').toggle(rights);
     $('.lblCompleted').toggle(!rights);
     filterRows();
