@@ -90,11 +90,7 @@ Public Class SiteClient
     End Sub
 
     Public Shared Function Execute(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
-        Using con As New NpgsqlConnection(ConnectionString), cmd As New NpgsqlCommand(sql, con)
-            con.Open()
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("p" & i, values(i))
-            Next
+        Using con As New NpgsqlConnection(ConnectionString), cmd As NpgsqlCommand = Command(con, sql, values)
             Return cmd.ExecuteNonQuery()
         End Using
     End Function
@@ -102,17 +98,20 @@ Public Class SiteClient
     'The first column of the rows that the query gives, joined by ",".
     Public Shared Function Query(ByVal sql As String, ByVal ParamArray values() As Object) As String
         Dim found As New List(Of String)
-        Using con As New NpgsqlConnection(ConnectionString), cmd As New NpgsqlCommand(sql, con)
-            con.Open()
-            For i As Integer = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("p" & i, values(i))
-            Next
-            Using reader As NpgsqlDataReader = cmd.ExecuteReader()
-                While reader.Read()
-                    found.Add(reader(0).ToString())
-                End While
-            End Using
+        Using con As New NpgsqlConnection(ConnectionString), reader As NpgsqlDataReader = Command(con, sql, values).ExecuteReader()
+            While reader.Read()
+                found.Add(reader(0).ToString())
+            End While
         End Using
         Return String.Join(",", found)
+    End Function
+
+    Private Shared Function Command(ByVal con As NpgsqlConnection, ByVal sql As String, ByVal values() As Object) As NpgsqlCommand
+        con.Open()
+        Dim cmd As New NpgsqlCommand(sql, con)
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("p" & i, values(i))
+        Next
+        Return cmd
     End Function
 End Class
