@@ -25,7 +25,7 @@ Namespace Cylaza.Mediware.CAS.Core
             Return GetTable("SELECT DISTINCT A.EM_CODE, E.EMC_NAME FROM HK_DUTYPLANDETL A JOIN EMPMASTER E ON E.EM_CODE = A.EM_CODE WHERE A.DP_SLNO = @p0 ORDER BY E.EMC_NAME", dpSlno)
         End Function
 
-        'One row for each date, employee and shift of the duties that match strCondition (given SQL on A) and whose cancelled flag is cancelled.
+        'One row for each date, employee and shift of the duties that match strCondition (given SQL on A) whose HDC_CANCELLED is the flag given ('N': the live duties).
         Public Function GetDateEmpDistinctDtailTbl(ByVal strCondition As String, ByVal cancelled As Char) As DataTable
             Return GetTable("SELECT A.DP_SLNO, A.DPD_SDATE, A.EM_CODE, E.EMC_NAME, A.SH_CODE, S.SHC_NAME, MAX(A.DUTYTYPE) AS DUTYTYPE, MAX(A.REMARKS) AS REMARKS, " &
                             "MAX(A.HDC_ONLEAVE) AS HDC_ONLEAVE, MAX(A.HDC_COMPLETED) AS HDC_COMPLETED " &
