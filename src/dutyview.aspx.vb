@@ -28,7 +28,7 @@ Partial Class HK_DutyView
             Dim dtEmp As New DataTable
             Me.RunScript("$('#divOverlaymsg').hide();")
             GetRights()
-            If Request.QueryString("dpSlno").Trim.Length > 0 Then
+            If If(Request.QueryString("dpSlno"), "").Trim.Length > 0 Then
                 Me.RunScript("calender();")
                 Dp_Slno = Request.QueryString("dpSlno").Trim
                 hidDpslno.Value = Request.QueryString("dpSlno").Trim
@@ -95,7 +95,7 @@ Partial Class HK_DutyView
             End If
 
 
-            msg = hkbll_obj.TransferDuty(hidEmpCode.Value.Trim, TransferDate, lblShift.Text, strNewEmployee.Trim, hidDpslno.Value, Status, desc)
+            msg = hkbll_obj.TransferDuty(hidEmpCode.Value.Trim, TransferDate, If(lblShift.Visible, lblShift.Text, CmbShiftSch.Value), strNewEmployee.Trim, hidDpslno.Value, Status, desc)
             ErrMsg = msg.Trim.Substring(msg.Trim.Length - 1)
             If ErrMsg.Trim = "E" Then
                 RunScript("ShowError('Warning','" & msg.Trim.Substring(0, msg.Trim.Length - 2) & "')")
@@ -176,7 +176,7 @@ Partial Class HK_DutyView
                 Throw New Exception("Invalid Second date")
             End If
 
-            msg = hkbll_obj.ExchangeDuty(hidExEmpCode.Value.Trim, chkDate, lblexshift.Text, cmbExEmploye.Value.Trim, hidDpslno.Value, cmbExShift.SelectedValue, ExWithDate, ErrStatus, strExcol, strExdesc)
+            msg = hkbll_obj.ExchangeDuty(hidExEmpCode.Value.Trim, chkDate, If(lblexshift.Visible, lblexshift.Text, CmbShiftEx.Value), cmbExEmploye.Value.Trim, hidDpslno.Value, cmbExShift.SelectedValue, ExWithDate, ErrStatus, strExcol, strExdesc)
             ErrMsg = msg.Trim.Substring(msg.Trim.Length - 1)
             If ErrMsg.Trim = "E" Then
                 RunScript("$('#divExchange').show();")
@@ -276,6 +276,7 @@ Partial Class HK_DutyView
         'To bind the values into datarepeater
         Dim hkbll_obj As New HouseKeepingBLL
         Dim dtCheck As DataTable = CreateDetailViewSchedule(Dp_Slno)
+        If IsNothing(dtCheck) Then Exit Sub
         Dim view As New DataView(dtCheck)
         view.Sort = "DPD_SDATE ASC"
         Me.RepDetailView.DataSource = view
@@ -285,7 +286,7 @@ Partial Class HK_DutyView
         Dim dtempStatus As New DataTable
         Dim lstForAllEmployee As New ListItem("--------All Employee-------", "")
         dtempStatus = hkbll_obj.GetScheduleBasedEmp(Request("dpSlno"))
-        If Not IsNothing(dtempStatus) Or dtempStatus.Rows.Count > 0 Then
+        If Not IsNothing(dtempStatus) AndAlso dtempStatus.Rows.Count > 0 Then
             Me.cmbEmpInSchedule.DataSource = dtempStatus
             Me.cmbEmpInSchedule.DataTextField = "EMC_NAME"
             Me.cmbEmpInSchedule.DataValueField = "EM_CODE"
@@ -536,7 +537,7 @@ Partial Class HK_DutyView
             dtschHCEMPNM.Dispose()
         Catch ex As Exception
             genclass_obj.AddToLogFile("Method : " & Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex)
-            RunScript("showError('Error','Error in " & ex.ToString & "...')")
+            RunScript("showError('Error','Error in " & System.Web.HttpUtility.JavaScriptStringEncode(ex.ToString) & "...')")
         End Try
     End Sub
     Private Sub ExchangeDuty(ByVal dpslno As String, ByVal Dutydate As String, ByVal EmpCode As String, ByVal empName As String, ByVal Shift As DataTable)
@@ -601,7 +602,7 @@ Partial Class HK_DutyView
             RunScript(" calender();")
         Catch ex As Exception
             genclass_obj.AddToLogFile("Method : " & Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex)
-            RunScript("showError('Error','Error in " & ex.ToString & "...')")
+            RunScript("showError('Error','Error in " & System.Web.HttpUtility.JavaScriptStringEncode(ex.ToString) & "...')")
         End Try
     End Sub
 
@@ -650,7 +651,7 @@ Partial Class HK_DutyView
             gen_fuc.AddToLogFile("Method : " & Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex)
 
 
-            RunScript("showError('Error','Error in Leave Marking" & ex.ToString & "...')")
+            RunScript("showError('Error','Error in Leave Marking" & System.Web.HttpUtility.JavaScriptStringEncode(ex.ToString) & "...')")
         End Try
 
     End Sub
@@ -707,6 +708,11 @@ Partial Class HK_DutyView
         Dim lstDutyPlan As New List(Of HK_DutyPlanDetailDto)
 
         Try
+            GetRights()
+            If Me.hdnRights.Value <> "Y" Then
+                RunScript("ShowError('Warning','No rights to mark duties completed')")
+                Exit Sub
+            End If
             With RepDetailView
                 For index As Integer = 0 To .Items.Count - 1
                     Dim dutyPlan_Dto As New HK_DutyPlanDetailDto
@@ -734,7 +740,7 @@ Partial Class HK_DutyView
         Catch ex As Exception
             'Add to Log
             genfuc.AddToLogFile("Method : " & Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex)
-
+            RunScript("ShowError('Error','Failed to Save')")
 
         End Try
 
@@ -766,6 +772,7 @@ Partial Class HK_DutyView
 
             '***********ends here
         Catch ex As Exception
+            Me.hdnRights.Value = "N"
             Dim genfuc As New GenFunction
             genfuc.AddToLogFile("Method : " & Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex)
         End Try

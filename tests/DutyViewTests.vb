@@ -97,6 +97,10 @@ Public Class DutyViewTests
         clerk.Open("SignIn.aspx")
         clerk.Post("UserCode", "CLK1", "UserName", "CLERK")
         Assert.Equal("N", clerk.Fields()("hdnRights"))
+
+        'The server itself refuses the clerk's save, whatever the page posts.
+        clerk.Post("__EVENTTARGET", "btSave", clerk.RowPrefix(Tomorrow, "E002") & "ChkCompleted", "on")
+        Assert.Equal("N", SiteClient.Query("SELECT HDC_COMPLETED FROM HK_DUTYPLANDETL WHERE EM_CODE = 'E002' AND DPD_SDATE = @p0", Tomorrow))
     End Sub
 
     <Fact>
