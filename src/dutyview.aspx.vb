@@ -444,10 +444,9 @@ Partial Class HK_DutyView
                 Dim commandArg As String()
                 commandArg = e.CommandArgument.ToString.Split(",")
                 Dim slnoForTransfer As String = commandArg(0)
-                Dim Dt_Date As String = commandArg(2)
-                Dim slnoEmpcode As String = commandArg(3)
-                Dim elnoEmpName As String = commandArg(4)
-                Dim slnoshift As String = ""
+                Dim empCode As String = commandArg(2)
+                Dim empName As String = commandArg(3)
+                Dim dutyDate As String = ""
                 Dim sqlDtTime As DataRow
                 Dim genfuc As New GenFunction
                 lineCount = commandArg.Count
@@ -460,20 +459,19 @@ Partial Class HK_DutyView
                     sqlDtshift.Rows.Add(sqlDtTime)
                     sqlDtshift.AcceptChanges()
                 Next i
-                slnoshift = commandArg(1)
+                dutyDate = commandArg(1)
                 Me.chkExDuty.Checked = False
                 genfuc.RunScript(Me, "$('#chkExDuty').attr('Data-chkstatus','U')", True)
-                Call TransferDuty(slnoForTransfer, slnoshift, Dt_Date, slnoEmpcode, sqlDtshift)
+                Call TransferDuty(slnoForTransfer, dutyDate, empCode, empName, sqlDtshift)
                 RunScript("showTrasferDiv();")
             Case "Exchange"
                 Dim commandArg() As String
                 commandArg = e.CommandArgument.ToString.Split(",")
                 Dim slnoForExchange As String = commandArg(0)
-                Dim slnoshift As String = ""
+                Dim dutyDate As String = ""
                 hidDpslno.Value = slnoForExchange
-                Dim d_date As String = commandArg(2)
-                Dim slnoEmp As String = commandArg(3)
-                Dim slnoEmpNam As String = commandArg(4)
+                Dim empCode As String = commandArg(2)
+                Dim empName As String = commandArg(3)
                 lineCount = commandArg.Count
 
                 sqlDtshift = New DataTable
@@ -485,8 +483,8 @@ Partial Class HK_DutyView
                     sqlDtshift.AcceptChanges()
                 Next i
 
-                slnoshift = commandArg(1)
-                Call ExchangeDuty(slnoForExchange, slnoshift, d_date, slnoEmp, sqlDtshift)
+                dutyDate = commandArg(1)
+                Call ExchangeDuty(slnoForExchange, dutyDate, empCode, empName, sqlDtshift)
 
                 sqlDtshift.Dispose()
                 RunScript("calender();")
