@@ -23,14 +23,12 @@ Partial Class HK_DutyView
         '-------------------------------------------------------------------------------------------
 
         If Not Page.IsPostBack Then
-            Dim Dp_Slno As String = ""
             Dim hkbll_obj As New HouseKeepingBLL
             Dim dtEmp As New DataTable
             Me.RunScript("$('#divOverlaymsg').hide();")
             GetRights()
             If If(Request.QueryString("dpSlno"), "").Trim.Length > 0 Then
                 Me.RunScript("calender();")
-                Dp_Slno = Request.QueryString("dpSlno").Trim
                 hidDpslno.Value = Request.QueryString("dpSlno").Trim
                 Session("DPSLNO") = Request.QueryString("dpSlno").Trim
                 Me.repeaterLoad(Session("DPSLNO").ToString.Trim)
@@ -163,7 +161,7 @@ Partial Class HK_DutyView
                 Exit Sub
             End If
 
-            strExcol = "EXCHENGE DUTY WITH " & cmbExEmploye.Value.ToString.Trim & ""
+            strExcol = "EXCHENGE DUTY WITH " & cmbExEmploye.Value.Trim & ""
             strExdesc = "EXCHANGE DUTY WITH " & Me.lblexemp.Text & ""
             If (genclass_obj.ConvertToDate(lblshexdate.Text, chkDate, "dd/MM/yyyy") = False) Then
                 genclass_obj.RunScript(Me, "ShowError('Error','Invalid First Date ')")
@@ -299,12 +297,9 @@ Partial Class HK_DutyView
     Private Function CreateDetailViewSchedule(ByVal Dp_Slno As String) As DataTable
         'purpose to create a detailviewSchedule
         'Scheduled date loop it with  
-        Dim dtReturn As New DataTable
-
         Dim dtScheduleDetailDate As New DataTable
         Dim DetailViewTable As New DataTable
         Dim strFloor As String = ""
-        Dim strRoom As String = ""
         Dim strBed As String = ""
         Dim strLoc As String = ""
         Dim strRem As String = ""
@@ -350,12 +345,10 @@ Partial Class HK_DutyView
                         Next
 
                         Dim strind As String = ""
-                        Dim dt_dis As New DataTable
                         Dim dtLoc As New DataTable
                         Dim dtR As New DataTable
                         Dim dtF As New DataTable
                         Dim dtRem As New DataTable
-                        dt_dis = dtReturn.DefaultView.ToTable(True)
                         dtLoc = dtLocation.DefaultView.ToTable(True)
                         dtR = dtBed.DefaultView.ToTable(True)
                         dtF = dtFloor.DefaultView.ToTable(True)
@@ -424,7 +417,7 @@ Partial Class HK_DutyView
         If addScriptTag Then
             Script = "$(document).ready(function() {   " & Script & "});"
         End If
-        ScriptManager.RegisterClientScriptBlock(CType(Me, System.Web.UI.Page), Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") + CStr(Rnd(1500)), Script, True)
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") + CStr(Rnd(1500)), Script, True)
 
     End Sub
     Protected Sub RepDetailView_ItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.RepeaterCommandEventArgs) Handles RepDetailView.ItemCommand
@@ -433,8 +426,6 @@ Partial Class HK_DutyView
         'for Exchange- Exchange  is happend for a date range selected for employee selected in the window
 
 
-        Dim shift As String = 0
-        Dim genclass_obj As New GenFunction
         Dim lineCount As Integer
         Dim sqlDtshift As DataTable
 
@@ -515,7 +506,7 @@ Partial Class HK_DutyView
                 CmbShiftSch.DataSource = Shift
                 CmbShiftSch.DataTextField = "Shift"
                 CmbShiftSch.DataBind()
-                lblShift.Text = CmbShiftSch.Value.ToString()
+                lblShift.Text = CmbShiftSch.Value
             Else
                 lblShift.Text = Shift.Rows(0)("Shift").ToString.Trim
                 lblShift.Visible = True
